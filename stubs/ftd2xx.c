@@ -64,22 +64,45 @@ int FT_ListDevices(void *arg1, char *arg2, unsigned flags)
     return FT_DEVICE_NOT_FOUND;
 }
 
+static int is_open(int32_t handle)
+{
+    return device_fd >= 0 && handle == device_handle;
+}
+
+/* The bytes waiting; fails once the handle is closed, or the module has closed the connection
+ * and nothing is left to read. */
+int FT_GetStatus(int32_t handle, uint32_t *rx_bytes, uint32_t *tx_bytes, uint32_t *events)
+{
+    char byte;
+    int waiting = 0;
+
+    if (!is_open(handle))
+        return FT_INVALID_HANDLE;
+    if (recv(device_fd, &byte, 1, MSG_PEEK | MSG_DONTWAIT) == 0 || ioctl(device_fd, FIONREAD, &waiting) != 0)
+        return FT_IO_ERROR;
+    *rx_bytes = waiting;
+    *tx_bytes = 0;
+    *events = 0;
+    return FT_OK;
+}
+
 int FT_OpenEx(char *arg1, unsigned flags, int32_t *handle)
 {
+    uint32_t waiting;
+
     (void)arg1;
     (void)flags;
-    if (device_fd >= 0)
+    /* Open already, unless the module has gone since: then it is opened anew, as a device
+     * plugged in again. */
+    if (device_fd >= 0 && FT_GetStatus(device_handle, &waiting, &waiting, &waiting) == FT_OK)
         return FT_DEVICE_NOT_OPENED;
+    if (device_fd >= 0)
+        close(device_fd);
     device_fd = connect_module();
     if (device_fd < 0)
         return FT_DEVICE_NOT_FOUND;
     *handle = ++device_handle;
     return FT_OK;
-}
-
-static int is_open(int32_t handle)
-{
-    return device_fd >= 0 && handle == device_handle;
 }
 
 int FT_Close(int32_t handle)
@@ -103,23 +126,6 @@ int FT_SetFlowControl(int32_t handle, uint16_t flow_control, unsigned char xon, 
     (void)xon;
     (void)xoff;
     return is_open(handle) ? FT_OK : FT_INVALID_HANDLE;
-}
-
-/* The bytes waiting; fails once the handle is closed, or the module has closed the connection
- * and nothing is left to read. */
-int FT_GetStatus(int32_t handle, uint32_t *rx_bytes, uint32_t *tx_bytes, uint32_t *events)
-{
-    char byte;
-    int waiting = 0;
-
-    if (!is_open(handle))
-        return FT_INVALID_HANDLE;
-    if (recv(device_fd, &byte, 1, MSG_PEEK | MSG_DONTWAIT) == 0 || ioctl(device_fd, FIONREAD, &waiting) != 0)
-        return FT_IO_ERROR;
-    *rx_bytes = waiting;
-    *tx_bytes = 0;
-    *events = 0;
-    return FT_OK;
 }
 
 int FT_Read(int32_t handle, char *buffer, uint32_t size, uint32_t *returned)
