@@ -162,6 +162,8 @@ Public Class ModuleServer
             Select Case code
                 Case "GS!", "ST!", "GB!", "GN!", "GT!", "GH!"
                     If arg <> "" Then Return Refused
+                Case "TX?", "GX!", "PX!"
+                    If index < 0 Or arg <> number.Value Then Return Refused
             End Select
 
             Select Case code
@@ -183,7 +185,6 @@ Public Class ModuleServer
                 Case "GH!"
                     line = "GH:" & playing
                 Case "TX?"
-                    If index < 0 Or arg <> number.Value Then Return Refused
                     Dim schedule As String = Nothing
                     If Not schedules.TryGetValue(tracks(index), schedule) Then schedule = NeverSet
                     line = "TX:" & nn & " " & schedule
@@ -195,10 +196,8 @@ Public Class ModuleServer
                         CInt(g(5).Value) > 127 Or CInt(g(6).Value) > 5 Then Return Refused
                     schedules(tracks(index)) = arg.Substring(arg.IndexOf(" ") + 1)
                 Case "GX!"
-                    If index < 0 Or arg <> number.Value Then Return Refused
                     line = "GF:" & tracks(index)
                 Case "PX!"
-                    If index < 0 Or arg <> number.Value Then Return Refused
                     playing = tracks(index)
                     playing_length = TimeSpan.FromSeconds(New FileInfo(Path.Combine(card, playing)).Length / BytesPerSecond)
                     playing_run.Restart()
