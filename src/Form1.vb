@@ -343,9 +343,9 @@ Public Class Form1
 
         If RadioButtonLAN.Checked Then
 
-            EP.Address = IPAddress.Parse(TextBoxIPAddress.Text)
-            EP.Port = TextBoxTCPPort.Text
             Try
+                EP.Address = IPAddress.Parse(TextBoxIPAddress.Text)
+                EP.Port = TextBoxTCPPort.Text
                 Call server.Connect(EP)
                 ' Non-blocking, so Receive in sendCommandToModule returns at once and the timeout
                 ' is counted by its own loop.
@@ -358,14 +358,18 @@ Public Class Form1
 
         If RadioButtonSerial.Checked Then
 
-            SerialPort.PortName = TextBoxCOMPort.Text
-            SerialPort.BaudRate = TextBoxBaudrate.Text
-            SerialPort.Open()
-            ' A port where CTS is not held is closed again at once, and the timer then treats the
-            ' module as not connected.
-            If SerialPort.CtsHolding = False Then
-                SerialPort.Close()
-            End If
+            Try
+                SerialPort.PortName = TextBoxCOMPort.Text
+                SerialPort.BaudRate = TextBoxBaudrate.Text
+                SerialPort.Open()
+                ' A port where CTS is not held is closed again at once, and the timer then treats the
+                ' module as not connected.
+                If SerialPort.CtsHolding = False Then
+                    SerialPort.Close()
+                End If
+            Catch ex As Exception
+                MessageBox.Show(ex.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
         End If
 
         If RadioButtonUSB.Checked Then
@@ -413,7 +417,7 @@ Public Class Form1
 
         RadioButtonLAN.Checked = True
 
-        Dim ds As System.IO.FileStream
+        Dim ds As System.IO.FileStream = Nothing
         Dim filename_Last As String = "last_ip_address.txt"
         Dim laenge_datei As Integer
         Dim speicher As Byte
@@ -483,6 +487,7 @@ Public Class Form1
             ds.Close()
 
         Catch ex As Exception
+            If ds IsNot Nothing Then ds.Close()
             TextBoxIPAddress.Text = "192.168.0.200"
             TextBoxDNS.Text = "branevio.example"
             TextBoxCOMPort.Text = "COM1"
@@ -490,8 +495,13 @@ Public Class Form1
         End Try
 
         server = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
-        ' This address is replaced from the text box when Connect is pressed.
-        EP = New IPEndPoint(IPAddressToLong(TextBoxIPAddress.Text), TextBoxTCPPort.Text)
+        ' This address is replaced from the text box when Connect is pressed, so a saved address
+        ' that does not parse leaves it at Any.
+        Try
+            EP = New IPEndPoint(IPAddressToLong(TextBoxIPAddress.Text), TextBoxTCPPort.Text)
+        Catch ex As Exception
+            EP = New IPEndPoint(IPAddress.Any, TextBoxTCPPort.Text)
+        End Try
         LabelUSB.Text = "USB-Device: ---"
         usb_connected = False
 
@@ -516,6 +526,7 @@ Public Class Form1
 
             If RadioButtonUSB.Checked Then
                 FT_Close(usb_handle)
+                usb_connected = False
             End If
         End If
 
@@ -532,6 +543,7 @@ Public Class Form1
         If usb_connected Then
 
             If GetStatusFromUSB() = 1 Then
+                FT_Close(usb_handle)
                 usb_connected = False
             End If
 
@@ -705,7 +717,7 @@ Public Class Form1
             split_string = GetStringFromSerialString("TX:", 3, 19)
         End If
 
-        If split_string <> "" Then
+        If split_string <> "" And split_string <> "---" Then
             ' The mask field is four decimal digits, not hex. All days is 127 and is sent as
             ' "0127". Bit 0 is Sunday, bits 1 to 6 are Monday to Saturday, 62 is Monday to Friday
             ' and 65 is Saturday plus Sunday.
@@ -1224,7 +1236,7 @@ Public Class Form1
             split_string = GetStringFromSerialString("TX:", 3, 19)
         End If
 
-        If split_string <> "" Then
+        If split_string <> "" And split_string <> "---" Then
 
             TimeStartTime.Value = New Date(2016, 1, 10, split_string.Substring(0, 2), split_string.Substring(3, 2), 0)
             TimeStopTime.Value = New Date(2016, 1, 10, split_string.Substring(6, 2), split_string.Substring(9, 2), 0)

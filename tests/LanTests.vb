@@ -19,6 +19,41 @@ Public Class LanTests
     End Sub
 
     <Fact>
+    Public Sub ConnectWithAFieldThatDoesNotParseShowsTheErrorAndStaysNotConnected()
+        Find(Of TextBox)("TextBoxIPAddress").Text = "no address"
+        Assert.Equal(1, ClickClosingBoxes("ButtonCOMConnect"))
+        Ticks()
+        Assert.Equal("Status: Not connected!", Text("LabelStatus"))
+
+        Find(Of RadioButton)("RadioButtonSerial").Checked = True
+        Find(Of TextBox)("TextBoxCOMPort").Text = Path.Combine(folder, "no port")
+        Assert.Equal(1, ClickClosingBoxes("ButtonCOMConnect"))
+        Ticks()
+        Assert.Equal("Status: Not connected!", Text("LabelStatus"))
+
+        ' The address saved by the first click does not keep the program from starting again.
+        form.Dispose()
+        Open()
+        Assert.Equal("no address", Text("TextBoxIPAddress"))
+    End Sub
+
+    ''' <summary>Clicks the button and returns how many message boxes it showed, closing each.</summary>
+    Private Function ClickClosingBoxes(ByVal name As String) As Integer
+        Dim boxes As Integer = 0
+        Using closer As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler closer.Tick, Sub()
+                                        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot form).ToArray()
+                                            box.Close()
+                                            boxes = boxes + 1
+                                        Next
+                                    End Sub
+            closer.Start()
+            Click(name)
+        End Using
+        Return boxes
+    End Function
+
+    <Fact>
     Public Sub TrackListLinesDescribeTheSchedules()
         AddTrack("D.MP3")
         AddTrack("E.MP3")
@@ -33,6 +68,33 @@ Public Class LanTests
         Assert.Equal("D.MP3 : Every 60 Minutes from 10:00 till 11:00 on Monday - Sunday ", List.Items(3))
         Assert.Equal("E.MP3 : Every 5 Minutes from 10:00 till 11:00 on Monday, Wednesday, Saturday", List.Items(4))
     End Sub
+
+    <Fact>
+    Public Sub ScheduleRepliesCutShortLeaveTheTracksListedByName()
+        server.Stop()
+        server = New CutScheduleModule(card)
+        port = server.Start(0)
+        ConnectLan()
+        Assert.Equal({"A.MP3", "B.MP3", "C.MP3"}, List.Items.Cast(Of String)())
+        ' The schedule that could not be read changes no control.
+        List.SelectedIndex = 1
+        Assert.Equal({False, False, False, False, False, False}, Intervals())
+    End Sub
+
+    ''' <summary>A module whose TX? replies end after "OK!" and the first characters of the schedule line.</summary>
+    Private Class CutScheduleModule
+        Inherits ModuleServer
+
+        Public Sub New(ByVal card As String)
+            MyBase.New(card, "UL2")
+        End Sub
+
+        Public Overrides Function Answer(ByVal command As String) As String
+            Dim reply As String = MyBase.Answer(command)
+            Return If(command.StartsWith("TX?"), reply.Substring(0, 11), reply)
+        End Function
+
+    End Class
 
     <Fact>
     Public Sub SelectingATrackLoadsItsSchedule()

@@ -136,7 +136,7 @@ Public Class ModuleServer
     ''' The reply to one command: "OK!" and, where the command has one, a second line, or "ER!"
     ''' when the command is unknown, names no track on the card or has malformed fields.
     ''' </summary>
-    Public Function Answer(ByVal command As String) As String
+    Public Overridable Function Answer(ByVal command As String) As String
 
         SyncLock gate
 
