@@ -168,10 +168,10 @@ Public Class Form1
     ''' </summary>
     Private Function GetReadStatusFromUSB() As Integer
 
-        Dim x, y, z As Integer
+        Dim events, rx_bytes, tx_bytes As Integer
 
-        If FT_GetStatus(usb_handle, y, z, x) = FT_OK Then
-            Return y
+        If FT_GetStatus(usb_handle, rx_bytes, tx_bytes, events) = FT_OK Then
+            Return rx_bytes
         Else
             Return 0
         End If
@@ -184,9 +184,9 @@ Public Class Form1
     ''' </summary>
     Private Function GetStatusFromUSB() As Integer
 
-        Dim x, y, z As Integer
+        Dim events, rx_bytes, tx_bytes As Integer
 
-        If FT_GetStatus(usb_handle, y, z, x) = FT_OK Then
+        If FT_GetStatus(usb_handle, rx_bytes, tx_bytes, events) = FT_OK Then
             Return 0
         Else
             Return 1
@@ -196,11 +196,11 @@ Public Class Form1
 
     Private Sub WriteStringToUSB(ByVal usb_string As String)
 
-        Dim x, y, z As Integer
+        Dim events, rx_bytes, tx_bytes As Integer
 
-        If FT_GetStatus(usb_handle, y, z, x) = FT_OK Then
+        If FT_GetStatus(usb_handle, rx_bytes, tx_bytes, events) = FT_OK Then
 
-            FT_Write(usb_handle, usb_string, usb_string.Length, z)
+            FT_Write(usb_handle, usb_string, usb_string.Length, tx_bytes)
 
         End If
 
@@ -212,14 +212,14 @@ Public Class Form1
     ''' </summary>
     Private Function ReadByteFromUSB() As Byte
 
-        Dim x, y, z As Integer
+        Dim events, rx_bytes, tx_bytes As Integer
         Dim usb_string As String
 
-        If FT_GetStatus(usb_handle, y, z, x) = FT_OK Then
-            If y > 0 Then
+        If FT_GetStatus(usb_handle, rx_bytes, tx_bytes, events) = FT_OK Then
+            If rx_bytes > 0 Then
 
                 usb_string = Space(1)
-                FT_Read(usb_handle, usb_string, 1, y)
+                FT_Read(usb_handle, usb_string, 1, rx_bytes)
 
                 Return AscW(usb_string)
 
