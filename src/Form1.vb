@@ -265,7 +265,7 @@ Public Class Form1
     ''' Saves the IP address, domain, COM port and baud rate as four CR LF lines, then opens the
     ''' selected interface. The TCP port is not saved.
     ''' </summary>
-    Private Sub ButtonCOM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCOMConnect.Click
+    Private Sub ButtonCOMConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCOMConnect.Click
 
         Dim ds As System.IO.FileStream
         Dim filename_Last As String = "last_ip_address.txt"
@@ -376,13 +376,13 @@ Public Class Form1
 
             If usb_connected = False Then
 
-                Dim x As Integer
+                Dim number_of_devices As Integer
                 Dim ft_device_info As String
 
-                x = 0
+                number_of_devices = 0
                 ft_device_info = ""
 
-                If FT_GetNumDevices(x, ft_device_info, FT_LIST_BY_NUMBER_ONLY) = FT_OK Then
+                If FT_GetNumDevices(number_of_devices, ft_device_info, FT_LIST_BY_NUMBER_ONLY) = FT_OK Then
 
                     usb_description = Space(256)
                     ' Only device index 0 is used, even when several are counted. The driver
