@@ -708,7 +708,7 @@ Public Class Form1
         Dim configuration_string As String = ""
         Dim modus As Integer
         Dim count_configuration As Integer
-        Dim reti As String = ""
+        Dim weekdays_string As String = ""
 
         If sendControlCommandToModule("TX?" + CStr2New(index), 2, "TX:", 50) Then
             ' The 19 characters after "TX:" plus 3 follow the layout "HH:MM HH:MM dddd cc": start
@@ -725,78 +725,78 @@ Public Class Form1
             count_configuration = split_string.Substring(17, 2)
 
             If (modus And &H7F) = &H7F Then
-                reti = "Monday - Sunday "
+                weekdays_string = "Monday - Sunday "
             Else
 
                 If (modus And &H7F) = &H3E Then
-                    reti = "Monday - Friday"
+                    weekdays_string = "Monday - Friday"
                 Else
 
                     If (modus And &H7F) = &H41 Then
-                        reti = "Saturday - Sunday"
+                        weekdays_string = "Saturday - Sunday"
                     Else
 
                         Dim counter As Integer = 0
 
                         If Not (modus And &H2) = 0 Then
-                            reti = reti + "Monday"
+                            weekdays_string = weekdays_string + "Monday"
                             counter = counter + 1
                         End If
 
                         If Not (modus And &H4) = 0 Then
                             If counter > 0 Then
-                                reti = reti + ", "
+                                weekdays_string = weekdays_string + ", "
                             End If
 
-                            reti = reti + "Tuesday"
+                            weekdays_string = weekdays_string + "Tuesday"
                             counter = counter + 1
 
                         End If
 
                         If Not (modus And &H8) = 0 Then
                             If counter > 0 Then
-                                reti = reti + ", "
+                                weekdays_string = weekdays_string + ", "
                             End If
 
-                            reti = reti + "Wednesday"
+                            weekdays_string = weekdays_string + "Wednesday"
                             counter = counter + 1
 
                         End If
 
                         If Not (modus And &H10) = 0 Then
                             If counter > 0 Then
-                                reti = reti + ", "
+                                weekdays_string = weekdays_string + ", "
                             End If
-                            reti = reti + "Thursday"
+                            weekdays_string = weekdays_string + "Thursday"
                             counter = counter + 1
 
                         End If
 
                         If Not (modus And &H20) = 0 Then
                             If counter > 0 Then
-                                reti = reti + ", "
+                                weekdays_string = weekdays_string + ", "
                             End If
 
-                            reti = reti + "Friday"
+                            weekdays_string = weekdays_string + "Friday"
                             counter = counter + 1
                         End If
 
                         If Not (modus And &H40) = 0 Then
                             If counter > 0 Then
-                                reti = reti + ", "
+                                weekdays_string = weekdays_string + ", "
                             End If
 
-                            reti = reti + "Saturday"
+                            weekdays_string = weekdays_string + "Saturday"
                             counter = counter + 1
 
                         End If
 
                         If Not (modus And &H1) = 0 Then
                             If counter > 0 Then
-                                reti = reti + ", "
+                                weekdays_string = weekdays_string + ", "
                             End If
 
-                            reti = reti + "Sunday"
+                            weekdays_string = weekdays_string + "Sunday"
                             counter = counter + 1
                         End If
 
@@ -849,7 +849,7 @@ Public Class Form1
                 ' The name runs to three characters past the first "." in the reply. For
                 ' "OK!GF:SONG.MP3" the dot is at 10, so the length is 8 from index 6, which gives
                 ' "SONG.MP3". A track with no weekday bits shows only its name.
-                Return GetStringFromSerialString("GF:", 0, serial_string.IndexOf(".") - 2) + commando_string + configuration_string + reti
+                Return GetStringFromSerialString("GF:", 0, serial_string.IndexOf(".") - 2) + commando_string + configuration_string + weekdays_string
             Else
                 Return GetStringFromSerialString("GF:", 0, serial_string.IndexOf(".") - 2)
             End If
