@@ -269,7 +269,7 @@ Public Class Form1
 
         Dim ds As System.IO.FileStream
         Dim filename_Last As String = "last_ip_address.txt"
-        Dim i, y As Integer
+        Dim file_length, y As Integer
 
         Try
             ds = File.OpenWrite(filename_Last)
@@ -277,66 +277,56 @@ Public Class Form1
             ds = File.Create(filename_Last)
         End Try
 
-        i = TextBoxIPAddress.Text.Length + TextBoxDNS.Text.Length + TextBoxCOMPort.Text.Length + TextBoxBaudrate.Text.Length + 8
-
         y = 0
 
         Do While y < TextBoxIPAddress.Text.Length
 
             ds.WriteByte(AscW(TextBoxIPAddress.Text(y)))
 
-            i = i - 1
             y = y + 1
         Loop
         ds.WriteByte(13)
         ds.WriteByte(10)
-        i = i - 2
         y = 0
 
         Do While y < TextBoxDNS.Text.Length
 
             ds.WriteByte(AscW(TextBoxDNS.Text(y)))
 
-            i = i - 1
             y = y + 1
         Loop
         ds.WriteByte(13)
         ds.WriteByte(10)
-        i = i - 2
         y = 0
 
         Do While y < TextBoxCOMPort.Text.Length
 
             ds.WriteByte(AscW(TextBoxCOMPort.Text(y)))
 
-            i = i - 1
             y = y + 1
         Loop
 
         ds.WriteByte(13)
         ds.WriteByte(10)
-        i = i - 2
         y = 0
 
         Do While y < TextBoxBaudrate.Text.Length
 
             ds.WriteByte(AscW(TextBoxBaudrate.Text(y)))
 
-            i = i - 1
             y = y + 1
         Loop
 
         ds.WriteByte(13)
         ds.WriteByte(10)
-        i = i - 2
 
-        i = TextBoxIPAddress.Text.Length + TextBoxDNS.Text.Length + TextBoxCOMPort.Text.Length + TextBoxBaudrate.Text.Length + 8
+        file_length = TextBoxIPAddress.Text.Length + TextBoxDNS.Text.Length + TextBoxCOMPort.Text.Length + TextBoxBaudrate.Text.Length + 8
 
         ' OpenWrite does not shorten an existing file, so bytes left from a longer earlier save
         ' are cut off. The 8 covers four CR LF pairs: fields totalling 22 characters give 30
         ' bytes.
-        If ds.Length > i Then
-            ds.SetLength(i)
+        If ds.Length > file_length Then
+            ds.SetLength(file_length)
         End If
 
         ds.Close()
