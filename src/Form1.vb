@@ -935,7 +935,7 @@ Public Class Form1
     ''' <summary>
     ''' Accepts digits only, so a sign, space or empty text all give -1. "0042" gives 42.
     ''' </summary>
-    Private Function CIntNew(ByVal text As String) As String
+    Private Function CIntNew(ByVal text As String) As Integer
 
         Dim i, y As Integer
 
@@ -960,13 +960,11 @@ Public Class Form1
     End Function
 
 
-    Private Function IPAddressToLong(ByVal IPAddress As String) As Long 'Function to convert and return the decimal value of IP address 
+    Private Function IPAddressToLong(ByVal ip_address As String) As Long 'Function to convert and return the decimal value of IP address 
 
-        Dim parts() As String = New String(3) {}
+        Dim parts() As String = Split(ip_address, ".") 'Split up the Ip address into four parts 
 
         Dim lngDecimalplaces As Long
-
-        parts = Split(IPAddress, ".") 'Split up the Ip address into four parts 
 
         lngDecimalplaces = parts(3) 'Convert the fourth (last) part of the IP address into decimal (1 dot = 1*256*256*256) 
 
@@ -1169,7 +1167,7 @@ Public Class Form1
     Private Sub ButtonTimeDate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonTimeDate.Click
 
         Timer.Enabled = False
-        Dim datum As Date = FormatDateTime(Now, DateFormat.GeneralDate)
+        Dim datum As Date = Now
         ' With the default first weekday, DatePart gives Sunday as 1, so this sends Sunday as 0
         ' and Saturday as 6. That matches bit 0 being Sunday in the schedule mask.
         Dim weekday As Integer = DatePart(DateInterval.Weekday, datum) - 1
