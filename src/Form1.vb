@@ -78,7 +78,7 @@ Public Class Form1
                     End Try
 
                     'Übertragung vom PC
-                    tosend = System.Text.Encoding.ASCII.GetBytes(command & Chr(13))
+                    tosend = System.Text.Encoding.ASCII.GetBytes(command & vbCr)
                     'Übertragung vom PC
                     Call server.Send(tosend)
 
@@ -91,7 +91,7 @@ Public Class Form1
                         SerialPort.ReadByte()
                     Loop
 
-                    SerialPort.Write(command & Chr(13))
+                    SerialPort.Write(command & vbCr)
                 End If
 
                 If RadioButtonUSB.Checked Then
@@ -99,7 +99,7 @@ Public Class Form1
                         ReadByteFromUSB()
                     Loop
 
-                    WriteStringToUSB(command & Chr(13))
+                    WriteStringToUSB(command & vbCr)
 
                 End If
             End If
